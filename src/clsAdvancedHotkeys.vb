@@ -66,6 +66,7 @@ Public Class clsAdvancedHotkeys
         If Mid(HotKey.AdditionalInformation, 4, 1) = "1" Then
             xMKeys = xMKeys Or ModKeys.MOD_WIN
         End If
+        RegisterHotKey(Me.Handle, HotKey.ID, xMKeys, CInt(Mid(HotKey.AdditionalInformation, 5)))
     End Sub
 
     ''' <summary>
