@@ -37,7 +37,8 @@ start)
 test)
     dotnet build -nologo -v q tests/X10MausTastatur.Tests.vbproj >/dev/null
     start_xvfb
-    runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+    packages="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
+    runner="${packages%/}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
     status=0
     mono "$runner" tests/bin/Debug/net48/X10MausTastatur.Tests.dll -parallel none -noappdomain -xml tests/bin/result.xml || status=$?
     # The tests take the console over while they run, so the failures and the count are read from
