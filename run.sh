@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 
 missing=()
 for package in mono-devel libmono-system-windows-forms4.0-cil xvfb xdotool gcc libx11-dev libxtst-dev; do
-    dpkg -s "$package" >/dev/null 2>&1 || missing+=("$package")
+    dpkg-query -W -f '${Status}' "$package" 2>/dev/null | grep -q "ok installed" || missing+=("$package")
 done
 if [ ${#missing[@]} -gt 0 ]; then
     sudo=""; [ "$(id -u)" = 0 ] || sudo=sudo
