@@ -56,7 +56,7 @@ Public Class frmHotkey
                     p = True
                     CurrentResult.KeyDescription = "KeyCode " & CInt(e.KeyCode)
                     cboKeys.Items(0) = CurrentResult.KeyDescription
-
+                    p = False
                 End If
                 e.Handled = True
         End Select
@@ -78,8 +78,12 @@ Public Class frmHotkey
         cboKeys.Items.AddRange(System.Enum.GetNames(GetType(Keys)))
         If Not mDefault Is Nothing Then
             ' Setting the selection and the boxes fires their change handlers, which copy the
-            ' defaults into CurrentResult.
+            ' defaults into CurrentResult. A key code without an enum name has no entry to select,
+            ' so the default key is copied first and then shown as the box's text.
+            CurrentResult.KeyCode = mDefault.KeyCode
+            CurrentResult.KeyDescription = mDefault.KeyDescription
             cboKeys.SelectedItem = System.Enum.GetName(GetType(Keys), mDefault.KeyCode)
+            If cboKeys.SelectedIndex = -1 Then cboKeys.Text = mDefault.KeyDescription
             chkStrg.Checked = mDefault.Strg
             chkAlt.Checked = mDefault.Alt
             chkShift.Checked = mDefault.Shift

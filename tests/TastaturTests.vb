@@ -8,6 +8,10 @@ Public Class TastaturTests
         Assert.True(TheHost.Inputs(21).CatchAddinfo(TheEvent, False))
         Assert.Equal("101075", TheEvent.AdditionalInformation)
         Assert.Equal("HotKey: Strg+Shift+K", TheEvent.Description)
+        TheEvent.AdditionalInformation = "11007"
+        Drive("^OK$", "click 1")
+        Assert.True(TheHost.Inputs(21).CatchAddinfo(TheEvent, True))
+        Assert.Equal("11007", TheEvent.AdditionalInformation)
     End Sub
 
     <Fact>
