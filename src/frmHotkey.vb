@@ -107,8 +107,9 @@ Public Class frmHotkey
                     p = True
                 End If
                 Dim s As String = InputBox("Bitte geben Sie den KeyCode in dezimaler Schreibweise ein.", "Keycodeeingabe (dezimal)")
-                ' On non-numeric input the current key code is left unchanged.
-                If Not IsNumeric(s) Then
+                ' On non-numeric input, or a number too large for a key code, the current key code is
+                ' left unchanged.
+                If Not IsNumeric(s) OrElse Math.Abs(CDbl(s)) > Integer.MaxValue Then
                     p = False
                     Exit Sub
                 End If
