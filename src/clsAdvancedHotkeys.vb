@@ -241,6 +241,8 @@ Public Class clsAdvancedHotkeys
     Public Sub ShowOptions() Implements IInput.ShowOptions, IOutput.ShowOptions
     End Sub
     Public Sub UnloadPlugin() Implements IInput.UnloadPlugin, IOutput.UnloadPlugin
+        ActID = -1
+        UnRegAll()
         MyHost = Nothing
     End Sub
 
