@@ -20,7 +20,7 @@ Imports X10Interfaces
 Public Class clsAdvancedHotkeys
     Implements IInput, IOutput
 
-#Region " Mandantory Plugin Functions for Input Plugins "
+#Region " Mandatory Plugin Functions for Input Plugins "
 
 #Region " PluginID "
 
@@ -34,7 +34,7 @@ Public Class clsAdvancedHotkeys
 #End Region
 
 
-#Region " XML Document "
+#Region " Armed Group "
 
     ''' <summary>
     ''' This is the currently armed group number. -1 means no group is armed.
@@ -93,7 +93,7 @@ Public Class clsAdvancedHotkeys
         If m.Msg = WM_HOTKEY AndAlso Hotkeys.Contains(CInt(m.WParam)) Then
             ' The event string is the armed group followed by the key string. Group 3 with
             ' "1000..." gives "31000...". It must be built before UnRegAll empties Hotkeys.
-            Dim AddInf As String = CInt(ActID) & (Hotkeys.Item(CInt(m.WParam))).AdditionalInformation
+            Dim AddInf As String = ActID & Hotkeys.Item(CInt(m.WParam)).AdditionalInformation
             ' Firing disarms the group, so the next press needs the action to run again.
             UnRegAll()
             ActID = -1
@@ -120,7 +120,7 @@ Public Class clsAdvancedHotkeys
         ' Only this plugin's definitions whose first character equals the group number are armed.
         ' The rest of their string is the key combination.
         Dim MyDefList As Collections.ObjectModel.Collection(Of StrucDefinition) = CType(MyHost.GetAdvancedController, IDefinitionControlling).GetDefinitionList()
-        Dim Anzahl As Boolean = False
+        Dim Gefunden As Boolean = False
         For Each tmpdef As StrucDefinition In MyDefList
             'Die Aktionen durchsuchen, die angefangen werden sollen...
             If tmpdef.Input.PluginID = MyPluginID AndAlso tmpdef.Input.AdditionalInformation.Substring(0, 1) = AdditionalInformation Then
@@ -136,11 +136,11 @@ Public Class clsAdvancedHotkeys
                 'Und registrieren
                 HotKeyReg(MyNewKey)
                 Hotkeys.Add(MyNewKey)
-                Anzahl = True
+                Gefunden = True
             End If
         Next
         ' ActID is set only if at least one definition matched. Otherwise nothing stays armed.
-        If Anzahl Then
+        If Gefunden Then
             Info.Show(EnumInfowichtigkeit.Bestaetigung, "ID " & AdditionalInformation & " aktiviert")
             ActID = CInt(AdditionalInformation)
         Else
@@ -252,7 +252,7 @@ Public Class clsAdvancedHotkeys
     ''' <summary>
     ''' The form exists only as a window for hotkey messages, so it hides itself on load.
     ''' </summary>
-    Private Sub TastaturIn_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub clsAdvancedHotkeys_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Hide()
     End Sub
 #End Region
