@@ -10,9 +10,9 @@ Public Class TastaturIn
 
     <System.Diagnostics.DebuggerStepThrough()> _
    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        ' &H312 is WM_HOTKEY; WParam carries the ID that HotKeyReg passed to RegisterHotKey. The
+        ' WParam of WM_HOTKEY carries the ID that HotKeyReg passed to RegisterHotKey. The
         ' reported event ID is 0, the index of the only entry in GetEventList.
-        If m.Msg = &H312 Then
+        If m.Msg = WM_HOTKEY Then
             If HotKeys.Contains(m.WParam) Then
                 MyHost.EventRaised(New StrucEvent(Me.MyPluginID, 0, HotKeys(m.WParam).AdditionalInformation))
             End If
