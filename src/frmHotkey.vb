@@ -6,7 +6,7 @@ Public Class frmHotkey
     Dim WindowsTasteUnten As Boolean
     Dim CurrentResult As New StrucKeyResult
     'Nutzereingabe für KeyCode durchgeführt?
-    Dim p As Boolean
+    Dim KeyCodeEingabeAktiv As Boolean
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = DialogResult.OK
@@ -53,10 +53,10 @@ Public Class frmHotkey
                 Else 'Nein: Eintrag 1 ändern und Boolean auf True
                     ' Set before entry 0 is replaced, so that a SelectedIndexChanged raised by the
                     ' replacement skips the input box.
-                    p = True
+                    KeyCodeEingabeAktiv = True
                     CurrentResult.KeyDescription = "KeyCode " & CInt(e.KeyCode)
                     cboKeys.Items(0) = CurrentResult.KeyDescription
-                    p = False
+                    KeyCodeEingabeAktiv = False
                 End If
                 e.Handled = True
         End Select
@@ -101,22 +101,22 @@ Public Class frmHotkey
         Select Case cboKeys.SelectedIndex
             Case 0
                 ' Guards against re-entry when entry 0 is rewritten below.
-                If p = True Then
+                If KeyCodeEingabeAktiv = True Then
                     Exit Sub
                 Else
-                    p = True
+                    KeyCodeEingabeAktiv = True
                 End If
                 Dim s As String = InputBox("Bitte geben Sie den KeyCode in dezimaler Schreibweise ein.", "Keycodeeingabe (dezimal)")
                 ' On non-numeric input, or a number too large for a key code, the current key code is
                 ' left unchanged.
                 If Not IsNumeric(s) OrElse Math.Abs(CDbl(s)) > Integer.MaxValue Then
-                    p = False
+                    KeyCodeEingabeAktiv = False
                     Exit Sub
                 End If
                 CurrentResult.KeyCode = CInt(s)
                 CurrentResult.KeyDescription = "KeyCode " & CInt(CurrentResult.KeyCode)
                 cboKeys.Items(0) = CurrentResult.KeyDescription
-                p = False
+                KeyCodeEingabeAktiv = False
                 Exit Sub
             Case 1
                 CurrentResult.KeyCode = Keys.Enter
